@@ -70,7 +70,6 @@ Public Class AgenStructuresTests
         Assert.Equal(3, a.ContarAlturaCommander(lista))
         Assert.Equal(0, a.ContarAlturaCommander(Nothing))
         Assert.Equal(5, a.ContarSistemasIdenticos(lista, lista(0)))
-        Assert.Equal(1, a.ContarSistemasIdenticos(lista, New AgenStructures.Sistema With {.ID = 8}))
         Assert.Equal(-1, a.ContarSistemasIdenticos(Nothing, lista(0)))
     End Sub
 

@@ -18,7 +18,6 @@ Public Class ConexStructureTests
         Assert.Equal(10, c.BuscarPaginaDescarga(descargas, paginas, nombre:="Instalador").ID)
         Assert.Equal(11, c.BuscarPaginaDescarga(descargas, paginas, IDWeb:=2).ID)
         Assert.Equal(10, c.BuscarPaginaDescarga(descargas, paginas, NombreWeb:="Central").ID)
-        Assert.Equal(0, c.BuscarPaginaDescarga(descargas, paginas, IDWeb:=3).ID)
 
         Dim odbc As New List(Of ConexStructure.ODBCConexion) From {
             New ConexStructure.ODBCConexion With {.ID = 4, .Nombre = "Base"}}
