@@ -235,8 +235,10 @@ Public Class AgenStructures
             For Each s As AgenStructures.DatosSistema In Listado
                 If id > 0 Then
                     If s.ID = id Then
-                        If LCase(Codigo) = s.CodigoAgencia Then Return s
+                        If LCase(Codigo) = LCase(s.CodigoAgencia) Then Return s
                     End If
+                ElseIf Len(Codigo) > 0 Then
+                    If LCase(Codigo) = LCase(s.CodigoAgencia) Then Return s
                 End If
             Next
             Return Nothing
@@ -275,7 +277,7 @@ Public Class AgenStructures
     ''' <summary>
     ''' Each filled criterion is checked on its own. An agency matching two criteria is added twice.
     ''' With all three empty the list is empty. Nombre is matched as a case-insensitive substring.
-    ''' The codes are lowercased, but CodAge and CodPlu are compared as stored.
+    ''' The codes are matched the same way against CodAge and CodPlu.
     ''' </summary>
     Public ReadOnly Property BuscarAgencias(ByVal listado As List(Of Agencia), Optional ByVal Nombre As String = "", Optional ByVal codPrincipal As String = "", Optional ByVal codJalvovex As String = "") As List(Of Agencia)
         Get
@@ -291,11 +293,11 @@ Public Class AgenStructures
 
 
                 If Len(codPrincipal) > 0 Then
-                    If InStr(s.CodAge, CodigoPrincipal) > 0 Then l.Add(s)
+                    If InStr(LCase(s.CodAge), CodigoPrincipal) > 0 Then l.Add(s)
                 End If
 
                 If Len(codJalvovex) > 0 Then
-                    If InStr(s.CodPlu, CodigoJalvovex) > 0 Then l.Add(s)
+                    If InStr(LCase(s.CodPlu), CodigoJalvovex) > 0 Then l.Add(s)
                 End If
             Next
             Return l

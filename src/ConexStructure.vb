@@ -121,9 +121,8 @@ Public Class ConexStructure
                     Dim web As PaginaWeb = BuscarPagina(paginas, s.Web)
                     If web.ID = IDWeb Then Return s
                 ElseIf Len(NombreWeb) > 0 Then
-                    ' If no page has that name, web.ID is 0, and entries whose Web is 0 match.
                     Dim web As PaginaWeb = BuscarPagina(paginas, Nombre:=NombreWeb)
-                    If web.ID = s.Web Then Return s
+                    If web.ID > 0 AndAlso web.ID = s.Web Then Return s
 
                 End If
             Next

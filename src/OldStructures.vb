@@ -74,16 +74,19 @@ Public Class OldStructures
         ' LockReadWrite keeps other processes from opening the file until FileClose runs.
         FileOpen(Archivo, path, OpenMode.Input, OpenAccess.Read, OpenShare.LockReadWrite)
         Dim Texto = ""
-        Do Until EOF(Archivo)
-            Texto = LineInput(Archivo)
-            ' Tags are matched against the whole raw line, so a tag with tabs or spaces around it
-            ' is not recognised. Lines outside a block are ignored.
-            Select Case Texto
-                Case "<Agencia>"
-                    Lista.Add(LeerDato(Archivo))
-            End Select
-        Loop
-        FileClose(Archivo)
+        Try
+            Do Until EOF(Archivo)
+                Texto = LineInput(Archivo)
+                ' Tags are matched against the whole raw line, so a tag with tabs or spaces around it
+                ' is not recognised. Lines outside a block are ignored.
+                Select Case Texto
+                    Case "<Agencia>"
+                        Lista.Add(LeerDato(Archivo))
+                End Select
+            Loop
+        Finally
+            FileClose(Archivo)
+        End Try
         Return Lista
     End Function
 
@@ -141,27 +144,30 @@ Public Class OldStructures
         Dim Archivo = FreeFile()
         FileOpen(Archivo, path, OpenMode.Input, OpenAccess.Read, OpenShare.LockReadWrite)
         Dim Texto = ""
-        Do Until EOF(Archivo)
-            Texto = LineInput(Archivo)
-            Select Case Texto
-                Case "<PrinData>"
-                    datos = LeerDatos(Archivo)
-                    ' LeerDatos returns a new Sistemas with no lists, so the lists are created
-                    ' only after it is assigned. A second <PrinData> block therefore discards
-                    ' every entry read before it.
-                    datos.Sistema = New List(Of Sistema)
-                    datos.SistemaE = New List(Of Sistema)
-                    datos.SInst = New List(Of Instalados)
-                ' A <Sistema> or <SistemaExtra> block before <PrinData> finds the list still
-                ' Nothing, and Add throws NullReferenceException, so <PrinData> must come first.
-                Case "<Sistema>"
-                    datos.Sistema.Add(LeerSistema(Archivo))
-                Case "<SistemaExtra>"
-                    datos.SistemaE.Add(LeerSistemaExtra(Archivo))
-            End Select
+        Try
+            Do Until EOF(Archivo)
+                Texto = LineInput(Archivo)
+                Select Case Texto
+                    Case "<PrinData>"
+                        datos = LeerDatos(Archivo)
+                        ' LeerDatos returns a new Sistemas with no lists, so the lists are created
+                        ' only after it is assigned. A second <PrinData> block therefore discards
+                        ' every entry read before it.
+                        datos.Sistema = New List(Of Sistema)
+                        datos.SistemaE = New List(Of Sistema)
+                        datos.SInst = New List(Of Instalados)
+                    ' A <Sistema> or <SistemaExtra> block before <PrinData> finds the list still
+                    ' Nothing, and Add throws NullReferenceException, so <PrinData> must come first.
+                    Case "<Sistema>"
+                        datos.Sistema.Add(LeerSistema(Archivo))
+                    Case "<SistemaExtra>"
+                        datos.SistemaE.Add(LeerSistemaExtra(Archivo))
+                End Select
 
-        Loop
-        FileClose({Archivo})
+            Loop
+        Finally
+            FileClose({Archivo})
+        End Try
         Return datos
     End Function
 

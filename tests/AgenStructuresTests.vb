@@ -15,7 +15,7 @@ Public Class AgenStructuresTests
     Public Sub BuscaAgenciasEquiposYDatos()
         Dim agencias As New List(Of AgenStructures.Agencia) From {
             New AgenStructures.Agencia With {.id = 1, .Nombre = "Norte", .CodAge = "n1", .CodPlu = "p1"},
-            New AgenStructures.Agencia With {.id = 2, .Nombre = "Sur", .CodAge = "s2", .CodPlu = "p2"}}
+            New AgenStructures.Agencia With {.id = 2, .Nombre = "Sur", .CodAge = "S2", .CodPlu = "p2"}}
         Assert.Equal(2, a.BuscarAgencia(agencias, "Norte", 2).id)
         Assert.Equal(1, a.BuscarAgencia(agencias, "Norte").id)
         Assert.Equal(0, a.BuscarAgencia(agencias, "Nor").id)
@@ -30,10 +30,10 @@ Public Class AgenStructuresTests
         Assert.Equal(6, a.BuscarEquipo(equipos, 6).ID)
 
         Dim datos As New List(Of AgenStructures.DatosSistema) From {
-            New AgenStructures.DatosSistema With {.ID = 3, .CodigoAgencia = "ab"}}
-        Assert.Equal(3, a.BuscarDatosSistema(datos, "AB", 3).ID)
+            New AgenStructures.DatosSistema With {.ID = 3, .CodigoAgencia = "AB"}}
+        Assert.Equal(3, a.BuscarDatosSistema(datos, "ab", 3).ID)
         Assert.Equal(0, a.BuscarDatosSistema(datos, "zz", 3).ID)
-        Assert.Equal(0, a.BuscarDatosSistema(datos, "ab").ID)
+        Assert.Equal(3, a.BuscarDatosSistema(datos, "AB").ID)
     End Sub
 
     <Fact>

@@ -34,6 +34,10 @@ Public Class ArchivosTests
         Assert.Equal("Centro", lista(0).Localidad)
         Assert.Equal(8, lista(1).PID)
         Assert.Null(lista(1).Correo)
+
+        Dim malo As String = Escribir("malo.txt", "<Agencia>", "PID=x", "</Agencia>")
+        Assert.Throws(Of InvalidCastException)(Function() New OldStructures().ImportarDatosAgencias(malo))
+        Assert.Empty(New OldStructures().ImportarDatosAgencias(Escribir("malo.txt")))
     End Sub
 
     <Fact>
@@ -52,5 +56,9 @@ Public Class ArchivosTests
         Dim vacio = o.LeerPluX(Escribir("b.plux", "Nombre=Ventas"))
         Assert.Null(vacio.CodPrinc)
         Assert.Null(vacio.Sistema)
+
+        Dim antes As String = Escribir("c.plux", "<Sistema>", "Nombre=Ventas", "</Sistema>")
+        Assert.Throws(Of NullReferenceException)(Function() o.LeerPluX(antes))
+        Assert.Null(o.LeerPluX(Escribir("c.plux")).Sistema)
     End Sub
 End Class
