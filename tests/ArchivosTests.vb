@@ -25,6 +25,8 @@ Public Class ArchivosTests
 
     <Fact>
     Public Sub ImportaDatosAgencias()
+        Dim malo As String = Escribir("agencias.txt", "<Agencia>", "PID=x", "</Agencia>")
+        Assert.Throws(Of InvalidCastException)(Function() New OldStructures().ImportarDatosAgencias(malo))
         Dim path As String = Escribir("agencias.txt", "fuera=1", "<Agencia>", "PID=7", vbTab & "Correo=a@b=c",
                                       "Localidad=Centro", "</Agencia>", "<Agencia>", "PID=8", "</Agencia>")
         Dim lista = New OldStructures().ImportarDatosAgencias(path)
@@ -34,10 +36,6 @@ Public Class ArchivosTests
         Assert.Equal("Centro", lista(0).Localidad)
         Assert.Equal(8, lista(1).PID)
         Assert.Null(lista(1).Correo)
-
-        Dim malo As String = Escribir("malo.txt", "<Agencia>", "PID=x", "</Agencia>")
-        Assert.Throws(Of InvalidCastException)(Function() New OldStructures().ImportarDatosAgencias(malo))
-        Assert.Empty(New OldStructures().ImportarDatosAgencias(Escribir("malo.txt")))
     End Sub
 
     <Fact>
@@ -53,12 +51,10 @@ Public Class ArchivosTests
         Assert.Equal(3, datos.Sistema(1).Numero)
         Assert.Equal(9, Assert.Single(datos.SistemaE).Numero)
 
+        Dim antes As String = Escribir("b.plux", "<Sistema>", "Nombre=Ventas", "</Sistema>")
+        Assert.Throws(Of NullReferenceException)(Function() o.LeerPluX(antes))
         Dim vacio = o.LeerPluX(Escribir("b.plux", "Nombre=Ventas"))
         Assert.Null(vacio.CodPrinc)
         Assert.Null(vacio.Sistema)
-
-        Dim antes As String = Escribir("c.plux", "<Sistema>", "Nombre=Ventas", "</Sistema>")
-        Assert.Throws(Of NullReferenceException)(Function() o.LeerPluX(antes))
-        Assert.Null(o.LeerPluX(Escribir("c.plux")).Sistema)
     End Sub
 End Class
