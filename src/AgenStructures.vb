@@ -192,16 +192,16 @@ Public Class AgenStructures
     Public ReadOnly Property ContarAlturaCommander(ByVal sistemas As List(Of AgenStructures.Sistema)) As Integer
         Get
             Try
-                Dim extras, defecto As Integer
+                Dim defecto, extras As Integer
                 For Each s As AgenStructures.Sistema In sistemas
                     If s.NoSistemaDefecto = 0 Then
-                        extras += 1
-                    Else
                         defecto += 1
+                    Else
+                        extras += 1
                     End If
                 Next
-                If defecto > extras Then Return defecto
-                Return extras
+                If extras > defecto Then Return extras
+                Return defecto
             Catch ex As Exception
                 Return 0
             End Try
