@@ -90,11 +90,11 @@ Public Class OldStructures
         Return Lista
     End Function
 
-    Private Function LeerDato(ByVal datos As Integer) As DatosAgencia
+    Private Function LeerDato(ByVal archivo As Integer) As DatosAgencia
         Dim reg As New DatosAgencia
         Dim Texto As String
         Do
-            Texto = LineInput(datos)
+            Texto = LineInput(archivo)
             ' The closing tag is compared before tabs are removed, so it must stand alone on its
             ' line exactly as written. If it is absent, LineInput reads past the end of the file
             ' and throws.
@@ -171,11 +171,11 @@ Public Class OldStructures
         Return datos
     End Function
 
-    Private Function LeerDatos(ByVal datos As Integer) As Sistemas
+    Private Function LeerDatos(ByVal archivo As Integer) As Sistemas
         Dim reg As New Sistemas
         Dim Texto As String
         Do
-            Texto = LineInput(datos)
+            Texto = LineInput(archivo)
             If Texto = "</PrinData>" Then
                 Exit Do
             End If
@@ -207,11 +207,11 @@ Public Class OldStructures
         Loop
         Return reg
     End Function
-    Private Function LeerSistema(ByVal datos As Integer) As Sistema
+    Private Function LeerSistema(ByVal archivo As Integer) As Sistema
         Dim reg As New Sistema
         Dim Texto As String
         Do
-            Texto = LineInput(datos)
+            Texto = LineInput(archivo)
             If Texto = "</Sistema>" Then
                 Exit Do
             End If
@@ -237,11 +237,11 @@ Public Class OldStructures
     ''' This matches LeerSistema except for the closing tag. Only Nombre, Codigo, EPD, APD and
     ''' Numero are filled, and the other fields keep their defaults.
     ''' </summary>
-    Private Function LeerSistemaExtra(ByVal datos As Integer) As Sistema
+    Private Function LeerSistemaExtra(ByVal archivo As Integer) As Sistema
         Dim reg As New Sistema
         Dim Texto As String
         Do
-            Texto = LineInput(datos)
+            Texto = LineInput(archivo)
             If Texto = "</SistemaExtra>" Then
                 Exit Do
             End If
