@@ -159,7 +159,7 @@ Public Class AgenStructures
     Public Function GetAllIniStructures() As List(Of String)
         Dim suma As New List(Of String)
         Dim t As Integer
-        For t = 0 To 99
+        For t = 0 To IniDeSistema.Ninguno
             Dim val As Integer = Valor_a_Ini(t)
             If val <> 0 Then suma.Add(TraducirDeIniDeSistema(t))
         Next

@@ -13,7 +13,7 @@ Public Class ArchivStructures
             GetFileInfo.info = f
             GetFileInfo.id = -1
             GetFileInfo.tipo = LCase(GetFileInfo.info.Extension)
-            If GetFileInfo.tipo = ".gz" Then
+            If GetFileInfo.tipo = tipoArchivoComprimido Then
                 GetFileInfo.comprimido = 1
             End If
             GetFileInfo.nombre = f.FullName
@@ -34,7 +34,7 @@ Public Class ArchivStructures
                 fbase.info = f
                 fbase.id = -1
                 fbase.tipo = LCase(fbase.info.Extension)
-                If fbase.tipo = ".gz" Then
+                If fbase.tipo = tipoArchivoComprimido Then
                     fbase.comprimido = 1
                 End If
                 fbase.nombre = f.FullName
