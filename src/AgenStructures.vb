@@ -31,9 +31,7 @@ Public Class AgenStructures
             Dim traduccion As String = Replace(ini, " ", "_")
             traduccion = Replace(traduccion, ",", "_nm")
 
-            Dim tini As IniDeSistema
-            tini = System.Enum.Parse(GetType(IniDeSistema), traduccion)
-            Return tini
+            Return System.Enum.Parse(GetType(IniDeSistema), traduccion)
         End Get
     End Property
     ''' <summary>
@@ -43,8 +41,7 @@ Public Class AgenStructures
     Public ReadOnly Property Valor_a_Ini(ByVal valor As Integer) As IniDeSistema
         Get
             Dim tini As IniDeSistema = valor
-            Dim str As String = TraducirDeIniDeSistema(tini)
-            If IsNothing(str) Then Return (0)
+            If IsNothing(TraducirDeIniDeSistema(tini)) Then Return 0
             Return tini
         End Get
     End Property
@@ -160,8 +157,7 @@ Public Class AgenStructures
         Dim suma As New List(Of String)
         Dim t As Integer
         For t = 0 To IniDeSistema.Ninguno
-            Dim val As Integer = Valor_a_Ini(t)
-            If val <> 0 Then suma.Add(TraducirDeIniDeSistema(t))
+            If Valor_a_Ini(t) <> 0 Then suma.Add(TraducirDeIniDeSistema(t))
         Next
         Return suma
     End Function
@@ -314,10 +310,7 @@ Public Class AgenStructures
                 If id > 0 Then
                     If s.ID = id Then Return s
                 ElseIf Len(Nombre) > 0 Then
-                    Dim l As Integer = InStr(s.Nombre, Nombre)
-                    If l > 0 Then
-                        Return s
-                    End If
+                    If InStr(s.Nombre, Nombre) > 0 Then Return s
                 End If
             Next
             Return Nothing
@@ -335,10 +328,7 @@ Public Class AgenStructures
                 If id > 0 Then
                     If s.ID = id Then Return s
                 ElseIf Len(Nombre) > 0 Then
-                    Dim l As Integer = InStr(s.Nombre, Nombre)
-                    If l > 0 Then
-                        Return s
-                    End If
+                    If InStr(s.Nombre, Nombre) > 0 Then Return s
                 End If
             Next
             Return Nothing

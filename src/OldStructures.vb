@@ -166,7 +166,7 @@ Public Class OldStructures
 
             Loop
         Finally
-            FileClose({Archivo})
+            FileClose(Archivo)
         End Try
         Return datos
     End Function
